@@ -5,11 +5,6 @@ Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Hex &amp;H30D40 is 200,000 bytes, the most each port's flow buffer holds.
-    ''' </summary>
-    Const FLOW_MAX_BUFFER_LEN = &H30D40
-
-    ''' <summary>
     ''' sp_B is closed first so the data-flow port does not hold device B's port while m_UartB opens
     ''' it.
     ''' </summary>
