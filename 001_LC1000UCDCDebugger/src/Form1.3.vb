@@ -33,6 +33,14 @@ Partial Public Class Form1
         Next sName
     End Sub
 
+    ''' <summary>
+    ''' Mono raises no TextChanged when a drop-down list's selection changes, so the setting bound
+    ''' to its Text is written here.
+    ''' </summary>
+    Private Sub combo_List_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles combo_PortA.SelectedIndexChanged, combo_PortB.SelectedIndexChanged, combo_UartRate.SelectedIndexChanged, combo_WorkMode.SelectedIndexChanged, combo_RFLevel.SelectedIndexChanged
+        CType(sender, ComboBox).DataBindings("Text").WriteValue()
+    End Sub
+
     Private Sub bt_WriteA_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles bt_WriteA.Click
         Dim sZigbeeID As String
         Dim RFLevel As Integer
@@ -316,6 +324,9 @@ ReadError:
         ' The saved index selects a radio button. A value outside 0 to 2 leaves the designer
         ' defaults in place.
         My.Settings.Reload()
+        ' Mono's bindings do not follow Reload, so the saved ports are put in the lists filled above.
+        combo_PortA.DataBindings("Text").ReadValue()
+        combo_PortB.DataBindings("Text").ReadValue()
         Select Case (My.Settings.CHK_MODE)
             Case 0
                 rbMode1.Checked = True
