@@ -241,10 +241,11 @@ FAIL:
     ''' <summary>
     ''' May be called from any thread. Off the UI thread it re-invokes itself synchronously on the
     ''' UI thread, so the caller's buffer is read before Invoke returns. Only the first length bytes
-    ''' of data are dumped, so length must not exceed data.Length.
+    ''' of data are dumped, so length must not exceed data.Length. The form is asked, not rtb_Log:
+    ''' under Mono a control whose tab was never shown has no handle and never requires Invoke.
     ''' </summary>
     Private Sub AddToLog(ByVal dev As DEV_TYPE, ByVal isdata As Boolean, ByVal inorout As RW_TYPE, ByRef data As Byte(), ByVal length As Integer)
-        If (rtb_Log.InvokeRequired) Then
+        If (InvokeRequired) Then
             Dim d As New dlAddToLog(AddressOf AddToLog)
             [Invoke](d, New Object() {dev, isdata, inorout, data, length})
             Return
