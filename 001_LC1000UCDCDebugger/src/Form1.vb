@@ -117,8 +117,8 @@ Partial Public Class Form1
     Friend WithEvents Label27 As System.Windows.Forms.Label
     Friend WithEvents tbBytesToB As System.Windows.Forms.TextBox
     Friend WithEvents btFlowStart As System.Windows.Forms.Button
-    Friend WithEvents sp_A As System.IO.Ports.SerialPort
-    Friend WithEvents sp_B As System.IO.Ports.SerialPort
+    Friend WithEvents sp_A As CPolledSerialPort
+    Friend WithEvents sp_B As CPolledSerialPort
     Friend WithEvents lblTotalDataLength As System.Windows.Forms.Label
     Friend WithEvents btExport As System.Windows.Forms.Button
     Friend WithEvents Timer1 As System.Windows.Forms.Timer
