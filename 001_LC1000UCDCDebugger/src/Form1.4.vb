@@ -501,7 +501,7 @@ FAILED_EXIT:
         tb_Info.ForeColor = Color.Red
     End Sub
 
-    Private Sub btCheck_Click(sender As Object, e As EventArgs)
+    Private Sub btCheck_Click(sender As Object, e As EventArgs) Handles btCheck.Click
         Dim openFileDialog1 As OpenFileDialog = New OpenFileDialog()
 
         If Not (openFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK) Then

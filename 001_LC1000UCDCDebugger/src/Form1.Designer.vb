@@ -78,6 +78,7 @@ Partial Class Form1
         Me.TabPage4 = New System.Windows.Forms.TabPage()
         Me.num_TotalDataLength = New System.Windows.Forms.NumericUpDown()
         Me.btExport = New System.Windows.Forms.Button()
+        Me.btCheck = New System.Windows.Forms.Button()
         Me.GroupBox11 = New System.Windows.Forms.GroupBox()
         Me.lblVerifyB = New System.Windows.Forms.Label()
         Me.tbBytesFromA = New System.Windows.Forms.TextBox()
@@ -876,6 +877,7 @@ Partial Class Form1
         '
         Me.TabPage4.Controls.Add(Me.num_TotalDataLength)
         Me.TabPage4.Controls.Add(Me.btExport)
+        Me.TabPage4.Controls.Add(Me.btCheck)
         Me.TabPage4.Controls.Add(Me.GroupBox11)
         Me.TabPage4.Controls.Add(Me.GroupBox12)
         Me.TabPage4.Controls.Add(Me.lblTotalDataLength)
@@ -907,6 +909,15 @@ Partial Class Form1
         Me.btExport.TabIndex = 8
         Me.btExport.Text = "Export to File"
         Me.btExport.UseVisualStyleBackColor = True
+        '
+        'btCheck
+        '
+        Me.btCheck.Location = New System.Drawing.Point(251, 309)
+        Me.btCheck.Name = "btCheck"
+        Me.btCheck.Size = New System.Drawing.Size(122, 25)
+        Me.btCheck.TabIndex = 10
+        Me.btCheck.Text = "Check"
+        Me.btCheck.UseVisualStyleBackColor = True
         '
         'GroupBox11
         '

@@ -121,6 +121,7 @@ Partial Public Class Form1
     Friend WithEvents sp_B As CPolledSerialPort
     Friend WithEvents lblTotalDataLength As System.Windows.Forms.Label
     Friend WithEvents btExport As System.Windows.Forms.Button
+    Friend WithEvents btCheck As System.Windows.Forms.Button
     Friend WithEvents Timer1 As System.Windows.Forms.Timer
     Friend WithEvents num_PacketLength As System.Windows.Forms.NumericUpDown
     Friend WithEvents num_TotalDataLength As System.Windows.Forms.NumericUpDown

@@ -78,4 +78,21 @@ Public Class FlowTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Check_ConvertsTheChosenHexTextFileToBytes()
+        Dim path As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllText(path, "0A 1F ZZ 100 ff")
+        Dim f As Form1 = OpenForm()
+        Try
+            Click(f, f.TabPage4, f.btCheck)
+            AnswerFileDialog(path)
+            Assert.Equal("Complete!", CloseMessageBox())
+            Assert.Equal(New Byte() {&HA, &H1F, &HFF}, IO.File.ReadAllBytes(path & "_bin"))
+        Finally
+            OnUi(Sub() f.Close())
+            IO.File.Delete(path)
+            IO.File.Delete(path & "_bin")
+        End Try
+    End Sub
+
 End Class

@@ -86,6 +86,23 @@ Public Module Ui
         Return text
     End Function
 
+    ''' <summary>Waits for the open file dialog and answers it with path, as a user types it and clicks Open.</summary>
+    Public Sub AnswerFileDialog(ByVal path As String)
+        Const Hidden As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Assert.True(WaitFor(Function()
+                                For Each box As Form In Application.OpenForms
+                                    If box.GetType().Name = "DialogForm" Then
+                                        Dim dialog As Object = box.GetType().GetField("owner", Hidden).GetValue(box)
+                                        Dim fields As Type = GetType(FileDialog)
+                                        CType(fields.GetField("fileNameComboBox", Hidden).GetValue(dialog), ComboBox).Text = path
+                                        CType(fields.GetField("openSaveButton", Hidden).GetValue(dialog), Button).PerformClick()
+                                        Return True
+                                    End If
+                                Next
+                                Return False
+                            End Function))
+    End Sub
+
     ''' <summary>The lines the stand-in modules printed, from the log the test script gives them.</summary>
     Public Function ModuleLog() As String()
         Using reader As New IO.StreamReader(New IO.FileStream(Environment.GetEnvironmentVariable("RF_MODULES_LOG"), IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite))
