@@ -11,11 +11,6 @@ Public Class DeviceTests
         Return OnUi(Function() f.tb_Info.Text)
     End Function
 
-    Private Shared Sub Bind(ByVal f As Form1)
-        Click(f, f.TabPage1, f.bt_Binding)
-        Assert.True(WaitFor(Function() f.tb_Info.Text.Contains("Binding Success.")), Info(f))
-    End Sub
-
     <Fact>
     Public Sub WriteAAndB_StoreCheckedItemsInTheModules()
         Dim f As Form1 = OpenForm()

@@ -30,8 +30,7 @@ Public Class FlowTests
     Public Sub FlowTestAAndB_AfterBinding_VerifiesBothDirections()
         Dim f As Form1 = OpenForm()
         Try
-            Click(f, f.TabPage1, f.bt_Binding)
-            Assert.True(WaitFor(Function() f.tb_Info.Text.Contains("Binding Success.")))
+            Bind(f)
             RunFlow(f, f.rbFlowAandB, 1000)
             OnUi(Sub()
                      Assert.Equal("OK", f.lblVerifyA.Text)
@@ -47,8 +46,7 @@ Public Class FlowTests
     Public Sub Export_WritesTheCountedBytesOfEachDirection()
         Dim f As Form1 = OpenForm()
         Try
-            Click(f, f.TabPage1, f.bt_Binding)
-            Assert.True(WaitFor(Function() f.tb_Info.Text.Contains("Binding Success.")))
+            Bind(f)
             RunFlow(f, f.rbFlowAtoB, 500)
             Click(f, f.TabPage4, f.btExport)
             Assert.Equal("Export OK!", CloseMessageBox())

@@ -56,6 +56,12 @@ Public Module Ui
         Idle()
     End Sub
 
+    ''' <summary>Binds modules A and B with the Binding A &amp; B button.</summary>
+    Public Sub Bind(ByVal f As Form1)
+        Click(f, f.TabPage1, f.bt_Binding)
+        Assert.True(WaitFor(Function() f.tb_Info.Text.Contains("Binding Success.")), OnUi(Function() f.tb_Info.Text))
+    End Sub
+
     ''' <summary>Waits until the message loop has run everything queued before this call.</summary>
     Public Sub Idle()
         OnUi(Sub() Application.DoEvents())
