@@ -9,6 +9,7 @@ Imports LC_1000U_CDC_Debugger
 ''' </summary>
 Public Module Ui
     Private m_Invoker As Control
+    Private Const Hidden As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
 
     Public ReadOnly PortA As String = If(Environment.GetEnvironmentVariable("RF_PORT_A"), "/dev/ttyACM0")
     Public ReadOnly PortB As String = If(Environment.GetEnvironmentVariable("RF_PORT_B"), "/dev/ttyACM1")
@@ -37,14 +38,14 @@ Public Module Ui
              End Function)
     End Sub
 
-    ''' <summary>Shows a new Form1, as the program starts it, with ports A and B and the rate chosen.</summary>
-    Public Function OpenForm(Optional ByVal rate As String = "57600") As Form1
+    ''' <summary>Shows a new Form1, as the program starts it, with ports A and B and 57600 chosen.</summary>
+    Public Function OpenForm() As Form1
         Return OnUi(Function()
                         Dim f As New Form1()
                         f.Show()
                         f.combo_PortA.SelectedItem = PortA
                         f.combo_PortB.SelectedItem = PortB
-                        f.combo_UartRate.SelectedItem = rate
+                        f.combo_UartRate.SelectedItem = "57600"
                         Return f
                     End Function)
     End Function
@@ -82,7 +83,7 @@ Public Module Ui
         WaitFor(Function()
                     For Each box As Form In Application.OpenForms
                         If box.GetType().Name = "MessageBoxForm" Then
-                            text = CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box))
+                            text = CStr(box.GetType().GetField("msgbox_text", Hidden).GetValue(box))
                             box.Close()
                             Return True
                         End If
@@ -94,7 +95,6 @@ Public Module Ui
 
     ''' <summary>Waits for the open file dialog and answers it with path, as a user types it and clicks Open.</summary>
     Public Sub AnswerFileDialog(ByVal path As String)
-        Const Hidden As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
         Assert.True(WaitFor(Function()
                                 For Each box As Form In Application.OpenForms
                                     If box.GetType().Name = "DialogForm" Then
