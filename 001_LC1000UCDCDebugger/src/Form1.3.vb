@@ -153,11 +153,11 @@ Partial Public Class Form1
             End If
         End If
 
-        ' The exit command is sent only after config mode is entered again. If that fails, the
-        ' method returns with the text still black.
+        ' Config mode is entered again before the exit command. If that fails, WriteError still
+        ' sends the exit command and shows the text in red.
         If m_UartA.SetDeviceIntoConfigMode(1000) = False Then
             MsgBox("Set Device A Into Config Mode Error!")
-            Return
+            GoTo WriteError
         End If
 
         m_UartA.SetDeviceExitFromConfigMode()

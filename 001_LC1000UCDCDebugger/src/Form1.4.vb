@@ -26,7 +26,7 @@ Partial Public Class Form1
         End If
         If m_UartB.SetDeviceIntoConfigMode(1000) = False Then
             MsgBox("Set Device B Into Config Mode Error!")
-            Return
+            GoTo FAIL
         End If
 
         tb_Info.Text = "Write Configuration To Device B:" & vbCrLf
@@ -140,7 +140,7 @@ FAIL:
         End If
         If m_UartB.SetDeviceIntoConfigMode(1000) = False Then
             MsgBox("Set Device B Into Config Mode Error!")
-            Return
+            GoTo FAIL
         End If
 
         tb_Info.Text = ""
@@ -418,13 +418,13 @@ FAIL:
         tb_Info.Text &= "Open Device B..."
         If combo_PortB.Text.Length = 0 Then
             MsgBox("Please Select Device B Port!")
-            Return
+            GoTo FAILED_EXIT
         End If
         tb_Info.Text &= " OK" & vbCrLf
 
         If m_UartB.Open(combo_PortB.Text, CType(combo_UartRate.Text, Integer)) = False Then
             MsgBox("Open Device B Port Error!")
-            Return
+            GoTo FAILED_EXIT
         End If
         tb_Info.Text &= "Device B into Config Mode..."
         If m_UartB.SetDeviceIntoConfigMode(1000) = False Then

@@ -88,6 +88,20 @@ Public Class DeviceTests
     End Sub
 
     <Fact>
+    Public Sub Binding_WithNoPortB_FailsAndTakesDeviceAOutOfConfigMode()
+        Dim f As Form1 = OpenForm()
+        Try
+            OnUi(Sub() f.combo_PortB.SelectedIndex = -1)
+            Click(f, f.TabPage1, f.bt_Binding)
+            Assert.Equal("Please Select Device B Port!", CloseMessageBox())
+            Assert.True(WaitFor(Function() f.tb_Info.Text.EndsWith("Binding Fail." & vbCrLf)), Info(f))
+            Assert.True(OnUi(Function() f.m_UartA.m_DevicePort.DtrEnable))
+        Finally
+            OnUi(Sub() f.Close())
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CarrierOutput_AfterReadA_SendsChannelAndPower()
         Dim f As Form1 = OpenForm()
         Try
