@@ -371,7 +371,7 @@ Public Class CRFUartDevice
     Public Function GetSleepTime(ByRef time As UInt16) As Boolean
         Array.Clear(m_ParamBuffer, 0, m_ParamBuffer.Length)
         If WriteConfigToDevice(CMD.CMD_GET_SLEEP_TIME, 2, False) Then
-            time = BitConverter.ToUInt32(m_ParamBuffer, 0)
+            time = BitConverter.ToUInt16(m_ParamBuffer, 0)
             Return True
         End If
         Return False

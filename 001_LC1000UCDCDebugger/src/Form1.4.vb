@@ -509,31 +509,29 @@ FAILED_EXIT:
         End If
 
 
-        ' Encoding.Default is the system ANSI code page.
-        Dim sr As New StreamReader(openFileDialog1.FileName, System.Text.Encoding.Default)
-        ' The output is the input path plus "_bin". FileMode.Create overwrites an existing file.
-        Dim fs As New FileStream(openFileDialog1.FileName + "_bin", IO.FileMode.Create, IO.FileAccess.ReadWrite, IO.FileShare.Read)
-        Dim str As String = sr.ReadToEnd()
-        Dim ArrayOne() As String
-        Dim intI As Integer
+        ' Encoding.Default is the system ANSI code page. The output is the input path plus "_bin".
+        ' FileMode.Create overwrites an existing file. End Using closes both, also on an exception.
+        Using sr As New StreamReader(openFileDialog1.FileName, System.Text.Encoding.Default),
+            fs As New FileStream(openFileDialog1.FileName + "_bin", IO.FileMode.Create, IO.FileAccess.ReadWrite, IO.FileShare.Read)
+            Dim str As String = sr.ReadToEnd()
+            Dim ArrayOne() As String
+            Dim intI As Integer
 
-        ' Tokens are separated only by single spaces. Any token that does not parse as one hex
-        ' byte is dropped silently, including empty tokens from repeated spaces. For example, "0A
-        ' 1F ZZ 100" writes 0A 1F.
-        ArrayOne = Split(str, " ")
-        Dim i As Integer = 0
-        Dim j As Integer = 0
-        For intI = 0 To ArrayOne.Length - 1
-            Try
-                j = CByte("&h" + ArrayOne(intI))
-                fs.WriteByte(CByte(j))
-            Catch ex As Exception
+            ' Tokens are separated only by single spaces. Any token that does not parse as one hex
+            ' byte is dropped silently, including empty tokens from repeated spaces. For example, "0A
+            ' 1F ZZ 100" writes 0A 1F.
+            ArrayOne = Split(str, " ")
+            Dim i As Integer = 0
+            Dim j As Integer = 0
+            For intI = 0 To ArrayOne.Length - 1
+                Try
+                    j = CByte("&h" + ArrayOne(intI))
+                    fs.WriteByte(CByte(j))
+                Catch ex As Exception
 
-            End Try
-        Next
-
-        sr.Close()
-        fs.Close()
+                End Try
+            Next
+        End Using
         MsgBox("Complete!")
     End Sub
 
@@ -593,7 +591,7 @@ FAILED_EXIT:
         End If
 
         If ByteNum > 0 Then
-            sp_A.Read(m_FlowRecvBufferA, m_FlowRecvLength_A, ByteNum)
+            ByteNum = sp_A.Read(m_FlowRecvBufferA, m_FlowRecvLength_A, ByteNum)
             m_FlowRecvLength_A += ByteNum
 
             UpdateRecvBytes_A(m_FlowRecvLength_A)
@@ -608,7 +606,7 @@ FAILED_EXIT:
         End If
 
         If ByteNum > 0 Then
-            sp_B.Read(m_FlowRecvBufferB, m_FlowRecvLength_B, ByteNum)
+            ByteNum = sp_B.Read(m_FlowRecvBufferB, m_FlowRecvLength_B, ByteNum)
             m_FlowRecvLength_B += ByteNum
 
             UpdateRecvBytes_B(m_FlowRecvLength_B)

@@ -148,8 +148,8 @@ Partial Public Class Form1
                 count += 1
             Loop While count < 5
 
-            ' If either port failed to open, nothing starts and the button keeps its Start text
-            ' without a message.
+            ' If either port failed to open, nothing starts, the button keeps its Start text and
+            ' the last error is shown.
             If sp_A.IsOpen = True AndAlso sp_B.IsOpen = True Then
                 Try
                     sp_A.DtrEnable = True
@@ -193,6 +193,8 @@ Partial Public Class Form1
                 Catch ex
 
                 End Try
+            Else
+                MsgBox(ex.Message)
             End If
         Else
             ' Stop only resets the events. The threads exit on their next timeout, and Timer1 then
@@ -424,23 +426,19 @@ Partial Public Class Form1
         Dim file3 As String = Application.StartupPath + "\B_send.dat"
         Dim file4 As String = Application.StartupPath + "\B_recv.dat"
 
-        Dim fs7 As New FileStream(file1, FileMode.Create, FileAccess.ReadWrite, FileShare.Read)
-        Dim fs8 As New FileStream(file2, FileMode.Create, FileAccess.ReadWrite, FileShare.Read)
+        ' End Using closes every file opened so far, also when one of them fails.
+        Using fs7 As New FileStream(file1, FileMode.Create, FileAccess.ReadWrite, FileShare.Read),
+            fs8 As New FileStream(file2, FileMode.Create, FileAccess.ReadWrite, FileShare.Read),
+            fs9 As New FileStream(file3, FileMode.Create, FileAccess.ReadWrite, FileShare.Read),
+            fs10 As New FileStream(file4, FileMode.Create, FileAccess.ReadWrite, FileShare.Read)
 
-        Dim fs9 As New FileStream(file3, FileMode.Create, FileAccess.ReadWrite, FileShare.Read)
-        Dim fs10 As New FileStream(file4, FileMode.Create, FileAccess.ReadWrite, FileShare.Read)
+            ' Only the counted lengths are written, not the full buffers.
+            fs7.Write(m_FlowSendBufferA, 0, m_FlowSendLength_A)
+            fs8.Write(m_FlowRecvBufferA, 0, m_FlowRecvLength_A)
 
-        ' Only the counted lengths are written, not the full buffers.
-        fs7.Write(m_FlowSendBufferA, 0, m_FlowSendLength_A)
-        fs8.Write(m_FlowRecvBufferA, 0, m_FlowRecvLength_A)
-
-        fs9.Write(m_FlowSendBufferB, 0, m_FlowSendLength_B)
-        fs10.Write(m_FlowRecvBufferB, 0, m_FlowRecvLength_B)
-
-        fs7.Close()
-        fs8.Close()
-        fs9.Close()
-        fs10.Close()
+            fs9.Write(m_FlowSendBufferB, 0, m_FlowSendLength_B)
+            fs10.Write(m_FlowRecvBufferB, 0, m_FlowRecvLength_B)
+        End Using
 
         MsgBox("Export OK!")
     End Sub
@@ -512,12 +510,12 @@ Partial Public Class Form1
 
             ' A thread still running from the previous run blocks a restart until it has seen the
             ' reset event and exited.
-            If Not m_ThreadA Is Nothing AndAlso m_ThreadA.ThreadState = Threading.ThreadState.Running Then
+            If Not m_ThreadA Is Nothing AndAlso m_ThreadA.IsAlive Then
                 MsgBox("Thread A is running, please wait a moment!")
                 Exit Sub
             End If
 
-            If Not m_ThreadB Is Nothing AndAlso m_ThreadB.ThreadState = Threading.ThreadState.Running Then
+            If Not m_ThreadB Is Nothing AndAlso m_ThreadB.IsAlive Then
                 MsgBox("Thread B is running, please wait a moment!")
                 Exit Sub
             End If

@@ -359,7 +359,7 @@ Public Class CRFUartDevice
 
         Array.Clear(Me.m_ParamBuffer, 0, Me.m_ParamBuffer.Length)
         If (Me.WriteConfigToDevice(CMD.CMD_GET_SLEEP_TIME, 2, False)) Then
-            time = BitConverter.ToUInt32(Me.m_ParamBuffer, 0)
+            time = BitConverter.ToUInt16(Me.m_ParamBuffer, 0)
             Return True
         End If
         Return False
