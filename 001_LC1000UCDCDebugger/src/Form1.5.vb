@@ -165,8 +165,8 @@ Partial Public Class Form1
                     ' Both flags start True and each running thread clears only its own. In a
                     ' one-direction mode the idle flag stays True, so StopCheck waits only for the
                     ' thread that ran.
-                    m_FlowTrheadA_Stoped = True
-                    m_FlowTrheadB_Stoped = True
+                    m_FlowThreadA_Stopped = True
+                    m_FlowThreadB_Stopped = True
 
                     ' The events are set before the threads start, so their first WaitOne returns
                     ' at once.
@@ -226,7 +226,7 @@ Partial Public Class Form1
         Else
             ' Verification is armed only after every started sender has finished. It runs one
             ' second later from Timer1, not at once.
-            If m_FlowTrheadA_Stoped = True AndAlso m_FlowTrheadB_Stoped = True Then
+            If m_FlowThreadA_Stopped = True AndAlso m_FlowThreadB_Stopped = True Then
                 Timer1.Interval = 1000
                 Timer1.Enabled = True
             End If
@@ -246,7 +246,7 @@ Partial Public Class Form1
         ' Each sender restarts its own byte count at the start of a run.
         m_FlowSendLength_A = 0
 
-        m_FlowTrheadA_Stoped = False
+        m_FlowThreadA_Stopped = False
 
         While True
             ' The 100 ms wait doubles as the stop check. Once Stop resets the event, WaitOne times
@@ -290,7 +290,7 @@ Partial Public Class Form1
             End If
         End While
 
-        m_FlowTrheadA_Stoped = True
+        m_FlowThreadA_Stopped = True
         StopCheck()
     End Sub
 
@@ -305,7 +305,7 @@ Partial Public Class Form1
 
         m_FlowSendLength_B = 0
 
-        m_FlowTrheadB_Stoped = False
+        m_FlowThreadB_Stopped = False
 
         While True
             If m_FlowStartEvent_BtoA.WaitOne(FLOW_PACKET_LENGTH) Then
@@ -339,7 +339,7 @@ Partial Public Class Form1
             End If
         End While
 
-        m_FlowTrheadB_Stoped = True
+        m_FlowThreadB_Stopped = True
         StopCheck()
 
     End Sub

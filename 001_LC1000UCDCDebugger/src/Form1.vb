@@ -167,10 +167,10 @@ Partial Public Class Form1
     Private m_FlowThreadA As Threading.Thread = Nothing
     Private m_FlowThreadB As Threading.Thread = Nothing
     ''' <summary>
-    ''' Both flags start False; the names are used as they stand.
+    ''' Both flags start False.
     ''' </summary>
-    Private m_FlowTrheadA_Stoped As Boolean = False
-    Private m_FlowTrheadB_Stoped As Boolean = False
+    Private m_FlowThreadA_Stopped As Boolean = False
+    Private m_FlowThreadB_Stopped As Boolean = False
 
     ''' <summary>
     ''' All four flow buffers are declared with upper bound FLOW_MAX_BUFFER_LEN - 1, because a VB
