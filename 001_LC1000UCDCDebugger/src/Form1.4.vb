@@ -560,7 +560,7 @@ FAILED_EXIT:
 
     Private Sub UpdateSendBytes_B(ByVal bytes As Integer)
         If tbBytesToA.InvokeRequired Then
-            Dim d As New dlUpdateSendBytes_A(AddressOf UpdateSendBytes_B)
+            Dim d As New dlUpdateSendBytes_B(AddressOf UpdateSendBytes_B)
             [Invoke](d, New Object() {bytes})
             Return
         End If
@@ -569,7 +569,7 @@ FAILED_EXIT:
 
     Private Sub UpdateRecvBytes_B(ByVal bytes As Integer)
         If tbBytesFromA.InvokeRequired Then
-            Dim d As New dlUpdateRecvBytes_A(AddressOf UpdateRecvBytes_B)
+            Dim d As New dlUpdateRecvBytes_B(AddressOf UpdateRecvBytes_B)
             [Invoke](d, New Object() {bytes})
             Return
         End If
