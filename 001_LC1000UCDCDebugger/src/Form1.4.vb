@@ -514,19 +514,16 @@ FAILED_EXIT:
         Using sr As New StreamReader(openFileDialog1.FileName, System.Text.Encoding.Default),
             fs As New FileStream(openFileDialog1.FileName + "_bin", IO.FileMode.Create, IO.FileAccess.ReadWrite, IO.FileShare.Read)
             Dim str As String = sr.ReadToEnd()
-            Dim ArrayOne() As String
+            Dim tokens() As String
             Dim intI As Integer
 
             ' Tokens are separated only by single spaces. Any token that does not parse as one hex
             ' byte is dropped silently, including empty tokens from repeated spaces. For example, "0A
             ' 1F ZZ 100" writes 0A 1F.
-            ArrayOne = Split(str, " ")
-            Dim i As Integer = 0
-            Dim j As Integer = 0
-            For intI = 0 To ArrayOne.Length - 1
+            tokens = Split(str, " ")
+            For intI = 0 To tokens.Length - 1
                 Try
-                    j = CByte("&h" + ArrayOne(intI))
-                    fs.WriteByte(CByte(j))
+                    fs.WriteByte(CByte("&h" + tokens(intI)))
                 Catch ex As Exception
 
                 End Try

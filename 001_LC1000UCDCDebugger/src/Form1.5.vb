@@ -234,11 +234,6 @@ Partial Public Class Form1
     End Sub
 
     Private Sub FlowTestProc_AToB(ByVal obj As Object)
-        Dim form As Form1 = CType(obj, Form1)
-
-        Dim ipkt As Integer = 0
-        Dim iErrorPkt As Integer = 0
-        Dim PktLen As Integer = 0
         Dim tmpBuf(FLOW_PACKET_LENGTH - 1) As Byte
 
         Dim remainLen As Integer
@@ -274,7 +269,6 @@ Partial Public Class Form1
                             m_FlowSendLength_A += remainLen
                             UpdateSendBytes_A(m_FlowSendLength_A)
                         Catch ex As Exception
-                            Dim x As String = ex.Message
                         End Try
                         ' Writes are paced by the time CRFUartDevice.GetTimeout gives for this
                         ' baud rate and chunk length.
@@ -295,11 +289,6 @@ Partial Public Class Form1
     End Sub
 
     Private Sub FlowTestProc_BToA(ByVal obj As Object)
-        Dim form As Form1 = CType(obj, Form1)
-
-        Dim ipkt As Integer = 0
-        Dim iErrorPkt As Integer = 0
-        Dim PktLen As Integer = 0
         Dim tmpBuf(FLOW_PACKET_LENGTH - 1) As Byte
         Dim remainLen As Integer
 
@@ -325,7 +314,6 @@ Partial Public Class Form1
                             m_FlowSendLength_B += remainLen
                             UpdateSendBytes_B(m_FlowSendLength_B)
                         Catch ex As Exception
-                            Dim x As String = ex.Message
                         End Try
                         Thread.Sleep(CRFUartDevice.GetTimeout(sp_B.BaudRate, remainLen))
                     Else
@@ -626,7 +614,7 @@ Partial Public Class Form1
         Dim totalBytes As Integer = 0
         Dim totalErrBytes As Integer = 0
 
-        Dim i, len As Integer
+        Dim i As Integer
 
         Dim bError As Boolean
 
@@ -677,7 +665,7 @@ Partial Public Class Form1
         Dim totalBytes As Integer = 0
         Dim totalErrBytes As Integer = 0
 
-        Dim i, len As Integer
+        Dim i As Integer
 
         Dim bError As Boolean
 
