@@ -408,24 +408,24 @@ Partial Public Class Form1
     Private Sub btExport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btExport.Click
         ' The files go next to the executable. FileMode.Create overwrites the files from the
         ' previous export.
-        Dim file1 As String = Application.StartupPath + "\A_send.dat"
-        Dim file2 As String = Application.StartupPath + "\A_recv.dat"
+        Dim fileSendA As String = Application.StartupPath + "\A_send.dat"
+        Dim fileRecvA As String = Application.StartupPath + "\A_recv.dat"
 
-        Dim file3 As String = Application.StartupPath + "\B_send.dat"
-        Dim file4 As String = Application.StartupPath + "\B_recv.dat"
+        Dim fileSendB As String = Application.StartupPath + "\B_send.dat"
+        Dim fileRecvB As String = Application.StartupPath + "\B_recv.dat"
 
         ' End Using closes every file opened so far, also when one of them fails.
-        Using fs7 As New FileStream(file1, FileMode.Create, FileAccess.ReadWrite, FileShare.Read),
-            fs8 As New FileStream(file2, FileMode.Create, FileAccess.ReadWrite, FileShare.Read),
-            fs9 As New FileStream(file3, FileMode.Create, FileAccess.ReadWrite, FileShare.Read),
-            fs10 As New FileStream(file4, FileMode.Create, FileAccess.ReadWrite, FileShare.Read)
+        Using fsSendA As New FileStream(fileSendA, FileMode.Create, FileAccess.ReadWrite, FileShare.Read),
+            fsRecvA As New FileStream(fileRecvA, FileMode.Create, FileAccess.ReadWrite, FileShare.Read),
+            fsSendB As New FileStream(fileSendB, FileMode.Create, FileAccess.ReadWrite, FileShare.Read),
+            fsRecvB As New FileStream(fileRecvB, FileMode.Create, FileAccess.ReadWrite, FileShare.Read)
 
             ' Only the counted lengths are written, not the full buffers.
-            fs7.Write(m_FlowSendBufferA, 0, m_FlowSendLength_A)
-            fs8.Write(m_FlowRecvBufferA, 0, m_FlowRecvLength_A)
+            fsSendA.Write(m_FlowSendBufferA, 0, m_FlowSendLength_A)
+            fsRecvA.Write(m_FlowRecvBufferA, 0, m_FlowRecvLength_A)
 
-            fs9.Write(m_FlowSendBufferB, 0, m_FlowSendLength_B)
-            fs10.Write(m_FlowRecvBufferB, 0, m_FlowRecvLength_B)
+            fsSendB.Write(m_FlowSendBufferB, 0, m_FlowSendLength_B)
+            fsRecvB.Write(m_FlowRecvBufferB, 0, m_FlowRecvLength_B)
         End Using
 
         MsgBox("Export OK!")
