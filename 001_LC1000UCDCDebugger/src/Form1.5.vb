@@ -246,7 +246,7 @@ Partial Public Class Form1
         While True
             ' The 100 ms wait doubles as the stop check. Once Stop resets the event, WaitOne times
             ' out within 100 ms and the loop ends without sending further data.
-            If m_FlowStartEvent_AtoB.WaitOne(FLOW_PACKET_LENGTH) Then
+            If m_FlowStartEvent_AtoB.WaitOne(100) Then
                 remainLen = FLOW_PACKET_LENGTH
 
                 ' The last chunk is clamped to what remains. For a total of 250 the chunks are
@@ -274,7 +274,7 @@ Partial Public Class Form1
                         ' baud rate and chunk length.
                         Thread.Sleep(CRFUartDevice.GetTimeout(sp_A.BaudRate, remainLen))
                     Else
-                        Thread.Sleep(FLOW_PACKET_LENGTH)
+                        Thread.Sleep(100)
                     End If
                 Else
                     Exit While
@@ -297,7 +297,7 @@ Partial Public Class Form1
         m_FlowThreadB_Stopped = False
 
         While True
-            If m_FlowStartEvent_BtoA.WaitOne(FLOW_PACKET_LENGTH) Then
+            If m_FlowStartEvent_BtoA.WaitOne(100) Then
                 remainLen = FLOW_PACKET_LENGTH
 
                 Dim totalSent As Integer = remainLen + m_FlowSendLength_B
@@ -317,7 +317,7 @@ Partial Public Class Form1
                         End Try
                         Thread.Sleep(CRFUartDevice.GetTimeout(sp_B.BaudRate, remainLen))
                     Else
-                        Thread.Sleep(FLOW_PACKET_LENGTH)
+                        Thread.Sleep(100)
                     End If
                 Else
                     Exit While
@@ -619,7 +619,7 @@ Partial Public Class Form1
         Dim bError As Boolean
 
         While True
-            If m_TestStartEvent_AtoB.WaitOne(FLOW_PACKET_LENGTH) Then
+            If m_TestStartEvent_AtoB.WaitOne(100) Then
                 ' Stale input on the receiving side is cleared before sending. Otherwise leftover
                 ' bytes would be compared as this packet.
                 form.m_UartB.ClearInBuffer()
@@ -670,7 +670,7 @@ Partial Public Class Form1
         Dim bError As Boolean
 
         While True
-            If m_TestStartEvent_BtoA.WaitOne(FLOW_PACKET_LENGTH) Then
+            If m_TestStartEvent_BtoA.WaitOne(100) Then
                 form.m_UartA.ClearInBuffer()
                 form.m_UartB.WriteDataToDevice(m_SendBufferB, m_SendBufferB.Length)
                 ' m_SendBufferA.Length equals m_SendBufferB.Length, because all four buffers are
