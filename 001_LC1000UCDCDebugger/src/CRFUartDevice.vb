@@ -107,12 +107,12 @@ Public Class CRFUartDevice
     ''' </summary>
     Public Shared Function GetTimeout(ByVal Baudrate As Integer, ByVal BytesCnt As Integer) As Integer
         Dim Timeout As Double
-        Timeout = CDbl(BytesCnt * 10000) / CDbl(Baudrate)
+        Timeout = BytesCnt * 10000 / Baudrate
         Return CInt(Timeout)
     End Function
 
     Public Function GetTimeout(ByVal BytesCnt As Integer) As Integer
-        Return CInt(CDbl(BytesCnt * 10000) / CDbl(m_DevicePort.BaudRate))
+        Return CInt(BytesCnt * 10000 / m_DevicePort.BaudRate)
     End Function
 
     ''' <summary>
@@ -225,12 +225,12 @@ Public Class CRFUartDevice
         ' True becomes a nonzero byte and False becomes zero.
         m_SendBuffer(FMT.SAVEFLAG) = CByte(issave)
         m_SendBuffer(FMT.CMD) = cmd
-        m_SendBuffer(FMT.END0) = cstPKT_LEN
+        m_SendBuffer(FMT.END0) = &HD
         m_SendBuffer(FMT.END1) = &HA
 
         m_SendBuffer(FMT.LEN) = paramlen
         If paramlen > 0 Then
-            Array.Copy(m_ParamBuffer, 0, m_SendBuffer, CInt(FMT.P0), paramlen)
+            Array.Copy(m_ParamBuffer, 0, m_SendBuffer, FMT.P0, paramlen)
         End If
         ' The checksum slot must be zero before summing, or the previous packet's checksum would
         ' be counted in the new one.
@@ -265,16 +265,15 @@ Public Class CRFUartDevice
 
             respcnt = m_DevicePort.BytesToRead
             If respcnt >= cstPKT_LEN Then
-                respcnt = cstPKT_LEN
-                respcnt = m_DevicePort.Read(m_RecvBuffer, 0, respcnt)
+                respcnt = m_DevicePort.Read(m_RecvBuffer, 0, cstPKT_LEN)
 
                 RaiseEvent ConfigReadFromDeviceNotify(m_RecvBuffer, respcnt)
 
                 ' A reply is accepted only with a valid checksum and the same command byte echoed.
                 ' Its seven parameter bytes then replace m_ParamBuffer, which is where the Get
                 ' methods read their results from.
-                If (CalculateChecksum(m_RecvBuffer, 0, CByte(respcnt)) = 0) AndAlso (m_RecvBuffer(FMT.CMD) = m_SendBuffer(FMT.CMD)) Then
-                    Array.Copy(m_RecvBuffer, CInt(FMT.P0), m_ParamBuffer, 0, cstPARAM_MAX_LEN)
+                If (CalculateChecksum(m_RecvBuffer, 0, respcnt) = 0) AndAlso (m_RecvBuffer(FMT.CMD) = m_SendBuffer(FMT.CMD)) Then
+                    Array.Copy(m_RecvBuffer, FMT.P0, m_ParamBuffer, 0, cstPARAM_MAX_LEN)
                     Return True
                 End If
             End If
@@ -382,7 +381,7 @@ Public Class CRFUartDevice
         If WriteConfigToDevice(CMD.CMD_GET_TX_ADDR, 4, False) Then
             ' Prints the bytes in the same most-significant-first order. An empty string means no
             ' valid reply.
-            Return (m_ParamBuffer(3)).ToString("X2") & " " & (m_ParamBuffer(2)).ToString("X2") & " " & (m_ParamBuffer(1)).ToString("X2") & " " & (m_ParamBuffer(0)).ToString("X2")
+            Return m_ParamBuffer(3).ToString("X2") & " " & m_ParamBuffer(2).ToString("X2") & " " & m_ParamBuffer(1).ToString("X2") & " " & m_ParamBuffer(0).ToString("X2")
         End If
         Return ""
     End Function
@@ -407,16 +406,16 @@ Public Class CRFUartDevice
     Public Function GetLocalAddress() As String
         Array.Clear(m_ParamBuffer, 0, m_ParamBuffer.Length)
         If WriteConfigToDevice(CMD.CMD_GET_DEV_ADDR, 4, False) Then
-            Return (m_ParamBuffer(3)).ToString("X2") & " " & (m_ParamBuffer(2)).ToString("X2") & " " & (m_ParamBuffer(1)).ToString("X2") & " " & (m_ParamBuffer(0)).ToString("X2")
+            Return m_ParamBuffer(3).ToString("X2") & " " & m_ParamBuffer(2).ToString("X2") & " " & m_ParamBuffer(1).ToString("X2") & " " & m_ParamBuffer(0).ToString("X2")
         End If
         Return ""
     End Function
 
     Public Function GetIDN() As String
         Array.Clear(m_ParamBuffer, 0, m_ParamBuffer.Length)
-        If WriteConfigToDevice(CMD.CMD_GET_IDN, 7, False) Then
+        If WriteConfigToDevice(CMD.CMD_GET_IDN, cstPARAM_MAX_LEN, False) Then
             ' Unused trailing bytes come through as NUL characters.
-            Return New String(Encoding.ASCII.GetChars(m_ParamBuffer, 0, 7))
+            Return New String(Encoding.ASCII.GetChars(m_ParamBuffer, 0, cstPARAM_MAX_LEN))
         End If
         Return ""
     End Function

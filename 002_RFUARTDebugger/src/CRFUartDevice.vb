@@ -177,16 +177,16 @@ Public Class CRFUartDevice
         ' The result is the inverted low byte of the sum, so a whole valid packet sums to this
         ' value's complement. For example, bytes summing to &H1234 give &HCB, and &H34 + &HCB =
         ' &HFF, so rechecking the packet gives 0.
-        Return CByte((Not result) And &HFF)
+        Return (Not result) And &HFF
 
     End Function
 
     Private Sub Sleep(ByVal time As Integer)
 
-        Dim tmp = My.Computer.Clock.TickCount + time
+        Dim dwTickCount = My.Computer.Clock.TickCount + time
         Do
             Application.DoEvents()
-        Loop While My.Computer.Clock.TickCount < tmp
+        Loop While My.Computer.Clock.TickCount < dwTickCount
 
     End Sub
 
@@ -202,7 +202,7 @@ Public Class CRFUartDevice
         ' In VB, True converts to 255 here and False to 0.
         m_SendBuffer(FMT.SAVEFLAG) = CByte(issave)
         m_SendBuffer(FMT.CMD) = cmd
-        m_SendBuffer(FMT.END0) = cstPKT_LEN
+        m_SendBuffer(FMT.END0) = 13
         m_SendBuffer(FMT.END1) = 10
         m_SendBuffer(FMT.LEN) = paramlen
 
@@ -239,8 +239,7 @@ Public Class CRFUartDevice
 
             ret = m_DevicePort.BytesToRead
             If (ret >= cstPKT_LEN) Then
-                ret = cstPKT_LEN
-                ret = m_DevicePort.Read(m_RecvBuffer, 0, ret)
+                ret = m_DevicePort.Read(m_RecvBuffer, 0, cstPKT_LEN)
                 RaiseEvent ConfigReadFromDeviceNotify(m_RecvBuffer, ret)
                 ' A reply counts only when its own checksum verifies and it echoes the command
                 ' byte.
@@ -263,7 +262,7 @@ Public Class CRFUartDevice
 
         ' uartrate must be 1 to 1500000, or this divides by zero or falls below zero. For example,
         ' 115200 gives 12.
-        Dim rateValue As UInt16 = CType(1500000 \ uartrate - 1, UInt16)
+        Dim rateValue As UInt16 = 1500000 \ uartrate - 1
 
         Array.Clear(Me.m_ParamBuffer, 0, Me.m_ParamBuffer.Length)
         ' BitConverter follows host byte order, which puts the low byte first on little-endian
@@ -411,9 +410,9 @@ Public Class CRFUartDevice
     Public Function GetIDN() As String
 
         Array.Clear(Me.m_ParamBuffer, 0, Me.m_ParamBuffer.Length)
-        If (Me.WriteConfigToDevice(CMD.CMD_GET_IDN, 7, False)) Then
+        If (Me.WriteConfigToDevice(CMD.CMD_GET_IDN, cstPARAM_MAX_LEN, False)) Then
             ' Unused trailing bytes stay as NUL characters in the string.
-            Return New String(System.Text.Encoding.ASCII.GetChars(m_ParamBuffer, 0, 7))
+            Return New String(System.Text.Encoding.ASCII.GetChars(m_ParamBuffer, 0, cstPARAM_MAX_LEN))
         End If
         Return ""
 
