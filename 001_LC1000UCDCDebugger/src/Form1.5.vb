@@ -31,10 +31,6 @@ Partial Public Class Form1
 
 #End Region
 
-#Region "..Flow Test..."
-
-#End Region
-
     Private Const FLOW_PACKET_LENGTH As Integer = 100
 
 

@@ -1,6 +1,8 @@
 Partial Class Form1
     Inherits System.Windows.Forms.Form
 
+#Region " Windows Form Designer generated code "
+
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.  
     'Do not modify it using the code editor.
@@ -1206,5 +1208,7 @@ Partial Class Form1
         Me.ResumeLayout(False)
 
     End Sub
+
+#End Region
 
 End Class
