@@ -1,6 +1,6 @@
 Imports LC_1000U_CDC_Debugger
 
-''' <summary>The device jobs of the Setting and Packet Mode Test tabs, run against the stand-in modules.</summary>
+''' <summary>What the Setting and Packet Mode Test tabs do to the devices, run against the stand-in modules.</summary>
 Public Class DeviceTests
 
     Private Shared Function LastState(ByVal name As String) As String

@@ -1,6 +1,6 @@
 Imports RF_UART_Debugger
 
-''' <summary>Part 002's CRFUartDevice, run against the stand-in modules.</summary>
+''' <summary>The RFUARTDebugger library's CRFUartDevice, run against the stand-in modules.</summary>
 Public Class LibraryTests
 
     <Fact>
