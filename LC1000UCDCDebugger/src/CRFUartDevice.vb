@@ -287,7 +287,7 @@ Public Class CRFUartDevice
         ' 0x16E360 is 1,500,000. Example: 115200 gives 1500000 \ 115200 - 1 = 12, and GetUartRate
         ' turns 12 back into 115384, so the round trip is not exact. uartrate must be 23 to
         ' 1,500,000: zero divides by zero, and values outside that range overflow UInt16.
-        Dim SumRegValue As UInt16 = &H16E360 \ CLng(uartrate) - 1
+        Dim SumRegValue As UInt16 = &H16E360 \ uartrate - 1
         Array.Clear(m_ParamBuffer, 0, m_ParamBuffer.Length)
 
         ' BitConverter uses host byte order, so on little-endian Windows the low byte goes in P0.
